@@ -1,5 +1,5 @@
 Option Compare Text
-Module EzFileDir
+Public Module EzFileDir
     Public Function bgEzFile_DirExist(ByVal sDir As String) As Boolean
         Dim oDir As New System.IO.DirectoryInfo(sDir)
         bgEzFile_DirExist = False

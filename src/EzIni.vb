@@ -1,5 +1,7 @@
 Option Compare Text
-Module EzIni
+Public Module EzIni
+    Public sEzApr As String = ""
+    Public sEzAprU As String = ""
     Private bNet As Boolean
     ''' <summary>
     ''' Tries each ";"-separated folder in order and stops at the first one that holds ez.ini.
