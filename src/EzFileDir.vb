@@ -82,10 +82,11 @@ Public Module EzFileDir
     End Function
     Public Function bgEzFile_DelFile(ByVal sFile As String) As Boolean
         Dim oFile As New System.IO.FileInfo(sFile)
-        ' A missing file is skipped without error.
+        ' A missing file is skipped without error and gives False.
         bgEzFile_DelFile = False
         If oFile.Exists = True Then
             oFile.Delete()
+            bgEzFile_DelFile = True
         End If
     End Function
     ''' <summary>

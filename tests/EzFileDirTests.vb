@@ -53,9 +53,9 @@ Public Class EzFileDirTests
     <Fact>
     Public Sub DelFile_DeletesAndSkipsMissing()
         Dim sFile As String = MakeFile("d.txt")
-        bgEzFile_DelFile(sFile)
+        Assert.True(bgEzFile_DelFile(sFile))
         Assert.False(File.Exists(sFile))
-        bgEzFile_DelFile(sFile)
+        Assert.False(bgEzFile_DelFile(sFile))
     End Sub
 
     <Fact>
