@@ -27,11 +27,9 @@ Public Module EzFileDir
     ''' </summary>
     Public Function sgEzFile_CutFileExtName(ByVal sFname As String) As String
         Dim i As Integer = 1
-        Dim j As Integer
         Dim ilen As Integer = Len(sFname)
         sgEzFile_CutFileExtName = ""
         For i = ilen To 1 Step -1
-            j = Asc(Mid(sFname, i, 1))
             ' 92 and 47 are the backslash and slash character codes. Setting i to 1 makes this the
             ' last pass of the loop.
             If Asc(Mid(sFname, i, 1)) = 92 Or Asc(Mid(sFname, i, 1)) = 47 Then
