@@ -149,11 +149,8 @@ Public Module EzFileDir
     End Function
 
     Sub bgEzFile_WriteTxtFile(ByVal sFname As String, ByVal Lst As List(Of String))
-        Dim fileOpen As Boolean = True
-        Dim file As System.IO.FileInfo
         ' Any failure only shows a message box naming the path, so the caller gets no error.
         Try
-            file = New System.IO.FileInfo(sFname)
             Dim objstreamwriter As New System.IO.StreamWriter(sFname, False, System.Text.Encoding.GetEncoding("Big5"))
             For Each l As String In Lst
                 objstreamwriter.WriteLine(l)
@@ -163,13 +160,9 @@ Public Module EzFileDir
         Catch ex As Exception
             MsgBox(sFname & " 路徑無法製作檔案 !!")
         End Try
-        file = Nothing
     End Sub
     Sub bgEzFile_AppendTxtFile(ByVal sFname As String, ByVal Lst As List(Of String))
-        Dim fileOpen As Boolean = True
-        Dim file As System.IO.FileInfo
         Try
-            file = New System.IO.FileInfo(sFname)
             ' True appends to the file and creates it if it is absent.
             Dim objstreamwriter As New System.IO.StreamWriter(sFname, True, System.Text.Encoding.GetEncoding("Big5"))
             For Each l As String In Lst
@@ -180,6 +173,5 @@ Public Module EzFileDir
         Catch ex As Exception
             MsgBox(sFname & " 路徑無法製作檔案 !!")
         End Try
-        file = Nothing
     End Sub
 End Module
