@@ -37,43 +37,43 @@ Public Module EzIni
         Dim i As Integer
         Dim ii As Integer
         Dim iLen As Integer
-        Dim sTmp1() As String
-        Dim str1 As String
-        Dim str2 As String
-        Dim str3 As String
+        Dim sLines() As String
+        Dim sLine As String
+        Dim sKey As String
+        Dim sVal As String
         Dim bEx As Boolean
         ' Returns True once the file exists, even if it yields no lines, so the search stops at
         ' this folder.
         sInFileName = sPath & "\ez.ini"
         If bgEzFile_FileExist(sInFileName) = True Then
-            Dim sG As Object = bgEzFile_ReadFile(sInFileName)
-            If TypeName(sG) = "Nothing" Then
+            Dim oLines As Object = bgEzFile_ReadFile(sInFileName)
+            If TypeName(oLines) = "Nothing" Then
             Else
-                sTmp1 = sG
-                For i = 0 To sTmp1.Length - 1
-                    str1 = Trim(sTmp1(i))
+                sLines = oLines
+                For i = 0 To sLines.Length - 1
+                    sLine = Trim(sLines(i))
                     ' Blank lines and lines starting with "#" are skipped.
-                    If Len(str1) = 0 Or Mid(str1, 1, 1) = "#" Then
+                    If Len(sLine) = 0 Or Mid(sLine, 1, 1) = "#" Then
                     Else
-                        iLen = Len(str1)
-                        str2 = ""
-                        str3 = ""
+                        iLen = Len(sLine)
+                        sKey = ""
+                        sVal = ""
                         bEx = False
                         ' The key is everything before the first "=", and later "=" signs are
                         ' dropped, so "a=b=c" gives value "bc". Spaces around "=" stay in the key
                         ' and value, so "localpath = x" matches no key.
                         For ii = 1 To iLen
-                            If Mid(str1, ii, 1) = "=" Then
+                            If Mid(sLine, ii, 1) = "=" Then
                                 bEx = True
                             Else
                                 If bEx = True Then
-                                    str3 = str3 & Mid(str1, ii, 1)
+                                    sVal = sVal & Mid(sLine, ii, 1)
                                 Else
-                                    str2 = str2 & Mid(str1, ii, 1)
+                                    sKey = sKey & Mid(sLine, ii, 1)
                                 End If
                             End If
                         Next ii
-                        Call EzIni_Start_FindIniFile_ChkVal(str2, str3)
+                        Call EzIni_Start_FindIniFile_ChkVal(sKey, sVal)
                     End If
                 Next i
             End If
@@ -82,11 +82,11 @@ Public Module EzIni
             Return False
         End If
     End Function
-    Private Sub EzIni_Start_FindIniFile_ChkVal(ByVal S1 As String, ByVal S2 As String)
-        Select Case LCase(S1)
+    Private Sub EzIni_Start_FindIniFile_ChkVal(ByVal sKey As String, ByVal sVal As String)
+        Select Case LCase(sKey)
             ' A value that is not a number counts as 0.
             Case "network"
-                If Val(S2) = 0 Then '非網路版
+                If Val(sVal) = 0 Then '非網路版
                     bNet = False
                 Else
                     bNet = True
@@ -95,17 +95,17 @@ Public Module EzIni
                 ' networkpath only takes effect if a nonzero network line came earlier. bNet keeps
                 ' its value between calls.
                 If bNet = True Then
-                    sEzApr = S2
-                    sgEzCadAuth_AppPath = S2
-                    sgEzCadAuth_AppPath_NetWork = S2
+                    sEzApr = sVal
+                    sgEzCadAuth_AppPath = sVal
+                    sgEzCadAuth_AppPath_NetWork = sVal
                 End If
             Case "localpath"
                 ' localpath always applies, so whichever of networkpath and localpath comes later
                 ' sets sEzApr.
-                sEzApr = S2
-                sgEzCadAuth_AppPath = S2
-                sgEzCadAuth_AppPath_Local = S2
-                sEzAprU = S2
+                sEzApr = sVal
+                sgEzCadAuth_AppPath = sVal
+                sgEzCadAuth_AppPath_Local = sVal
+                sEzAprU = sVal
         End Select
     End Sub
 
