@@ -57,8 +57,8 @@ Public Module EzFileDir
         ' With no match the result is still a one-element array holding Nothing, so callers cannot
         ' tell none from one match by Length.
         Dim sFiles(0) As String
-        Dim sExxx As String = ""
-        If Mid(sExt, 1, 1) <> "." Then sExxx = UCase("." & sExt) Else sExxx = UCase(sExt)
+        Dim sDotExt As String = ""
+        If Mid(sExt, 1, 1) <> "." Then sDotExt = UCase("." & sExt) Else sDotExt = UCase(sExt)
         Dim dr1 As New System.IO.DirectoryInfo(sDir)
         ' A missing folder makes GetFiles throw DirectoryNotFoundException.
         Dim fsi As System.IO.FileInfo() = dr1.GetFiles()
@@ -69,7 +69,7 @@ Public Module EzFileDir
                 ReDim Preserve sFiles(i - 1)
                 If bInCludePath = True Then sFiles(i - 1) = fs.FullName Else sFiles(i - 1) = fs.Name
                 If bInCludeExt = False Then sFiles(i - 1) = sgEzFile_CutFileExtName(sFiles(i - 1))
-            ElseIf UCase(fs.Extension) = sExxx Then
+            ElseIf UCase(fs.Extension) = sDotExt Then
                 i = i + 1
                 ReDim Preserve sFiles(i - 1)
                 If bInCludePath = True Then sFiles(i - 1) = fs.FullName Else sFiles(i - 1) = fs.Name
